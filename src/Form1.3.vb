@@ -49,6 +49,14 @@ Partial Public Class Form1
     Dim y1clc() As Double
     Dim y2clc() As Double
     Dim pr() As protein
+    Dim line, rts, MGF_filename, filename1, ppms, CLN, c As String
+    Dim sl(), pns() As String
+    Dim nl, nprec, ns, nn1, nn2, nn, maxL As Integer
+    Dim np(), sdx(), sc() As Integer
+    Dim ps() As Long
+    Dim pm(), pi(), rt(), p1() As Double
+    Dim pt, rtt, frt, dm, dm1, dm2 As Double
+    Dim N14N15_1_Found, N14N15_2_Found, N14N15_3_Found As Boolean
 
 
 Private Sub Fragments_Match_H()

@@ -14,6 +14,7 @@ Partial Public Class Form1
     Friend WithEvents CheckBox9 As System.Windows.Forms.CheckBox
 
     Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ReDim a(110), ann(110), CLM(11), CLde(11), CLi(11), CLcl1(11), CLcl2(11)
         TextBox9.AppendText("TRTESTDIKRASSREADYLINKER")
         ComboBox1.Items.Add("DSS")
         ComboBox1.Items.Add("DTSP")
@@ -110,6 +111,11 @@ Partial Public Class Form1
         CheckBox8.CheckState = CheckState.Checked
         CheckBox7.CheckState = CheckState.Unchecked
         CheckBox6.CheckState = CheckState.Unchecked
+        ' Proton, water and hydronium masses, and the 15N-14N mass difference per nitrogen.
+        H = 1.007276
+        H2O = 18.010565
+        H3O = H2O + H
+        N14N15dm = 0.997035
         ' Indexed by the character code of the one-letter residue code, so a(71) is "G"; holds the
         ' monoisotopic residue masses of the 20 standard residues, and other codes are never set
         ' here.
