@@ -348,7 +348,8 @@ Partial Public Class Form1
     End Sub
     ''' <summary>
     ''' Rewrites the box as header/sequence pairs and then fills nr, pns and pr from the rewritten
-    ''' text. Every pass ends a header at Chr(13), which Environment.NewLine supplies.
+    ''' text. Every pass ends a header at the first character of Environment.NewLine, the line
+    ''' break that the box's text holds.
     ''' </summary>
     Private Sub Update_sequences()
         TextBox9.Text = UCase(TextBox9.Text)
@@ -364,7 +365,7 @@ Partial Public Class Form1
         Else
             b = ">"
             For ii = i1 + 1 To Len(x)
-                If Mid(x, ii, 1) <> Chr(13) Then
+                If Mid(x, ii, 1) <> Environment.NewLine(0) Then
                     b = b + Mid(x, ii, 1)
                 Else
                     b = b + Environment.NewLine
@@ -382,7 +383,7 @@ Partial Public Class Form1
                 i1 = i
                 b = b + Environment.NewLine + ">"
                 For ii = i1 + 1 To Len(x)
-                    If Mid(x, ii, 1) <> Chr(13) Then
+                    If Mid(x, ii, 1) <> Environment.NewLine(0) Then
                         b = b + Mid(x, ii, 1)
                     Else
                         b = b + Environment.NewLine
@@ -409,7 +410,7 @@ Partial Public Class Form1
                 ReDim Preserve pns(npr)
                 i1 = i
                 For ii = i1 + 1 To Len(b)
-                    If Mid(b, ii, 1) = Chr(13) Then Exit For
+                    If Mid(b, ii, 1) = Environment.NewLine(0) Then Exit For
                 Next ii
                 i = ii
             End If
@@ -440,7 +441,7 @@ Partial Public Class Form1
                 k = k + 1
                 i1 = i
                 For ii = i1 + 1 To Len(b)
-                    If Mid(b, ii, 1) <> Chr(13) Then
+                    If Mid(b, ii, 1) <> Environment.NewLine(0) Then
                         pns(k) = pns(k) + Mid(b, ii, 1)
                     Else
                         Exit For
@@ -471,8 +472,8 @@ Partial Public Class Form1
         filename1 = filePicker.FileName
         FileOpen(1, filename1, OpenMode.Input)
         Do While Not EOF(1)
-            ' LineInput strips the line ending, so it is added back to keep headers ending in
-            ' Chr(13).
+            ' LineInput strips the line ending, so it is added back to keep headers ending at a
+            ' line break.
             line = LineInput(1) + Environment.NewLine
             TextBox9.AppendText(line)
         Loop
