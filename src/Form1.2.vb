@@ -80,7 +80,7 @@ Partial Public Class Form1
                 LineInput(1) : nl = nl + 1
                 line = LineInput(1) : nl = nl + 1
                 pm(nprec) = Val(Mid(line, 9))
-                pi(nprec) = Val(sl(1))
+                pi(nprec) = Val(Mid(line, InStr(line, " ") + 1))
                 line = LineInput(1) : nl = nl + 1
                 pc(nprec) = Val(Mid(line, 8, 1))
                 line = LineInput(1) : nl = nl + 1
