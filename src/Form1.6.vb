@@ -320,7 +320,8 @@ Partial Public Class Form1
             Dim myGraph As Graphics
 
             ' Drawing through CreateGraphics is not kept by the form. Anything that makes the
-            ' window repaint erases the plot.
+            ' window repaint erases the plot, so the new window's first paint runs before it.
+            Application.DoEvents()
             myGraph = form2.CreateGraphics()
 
             ' Plot area: x from ltx to ltx + 730, baseline at y = lty + 400, and the top of the y
