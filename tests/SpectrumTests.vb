@@ -13,6 +13,12 @@ Public Class SpectrumTests
         results.SelectedIndex = results.Items.Cast(Of String)().ToList().FindIndex(Function(l) l.Contains("AGKLVEK"))
     End Sub
 
+    Private Shared Function OpenSpectrum(main As Form, folder As String) As Form
+        RunAndSelectMatch(main, folder, True)
+        ClickAnswering(main, "Button6")
+        Return SpectrumViews().Single()
+    End Function
+
     Private Shared Function SpectrumViews() As Form()
         Return Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Text = "MS/MS spectrum view").ToArray()
     End Function
@@ -22,9 +28,7 @@ Public Class SpectrumTests
         Dim folder = DataCopy()
         WithProgram(
             Sub(main)
-                RunAndSelectMatch(main, folder, True)
-                ClickAnswering(main, "Button6")
-                Dim view = SpectrumViews().Single()
+                Dim view = OpenSpectrum(main, folder)
                 Dim mgf = File.ReadAllLines(Path.Combine(folder, "spectra.mgf"))
                 Dim first = Array.IndexOf(mgf, "TITLE=crosslink scan 100")
                 Assert.Equal(mgf.Skip(first).Take(mgf.Length - first), view.Controls.OfType(Of ListBox)().Single().Items.Cast(Of String)())
@@ -59,9 +63,7 @@ Public Class SpectrumTests
         Dim folder = DataCopy()
         WithProgram(
             Sub(main)
-                RunAndSelectMatch(main, folder, True)
-                ClickAnswering(main, "Button6")
-                Dim view = SpectrumViews().Single()
+                Dim view = OpenSpectrum(main, folder)
                 Dim mouse = Sub(name As String, x As Integer, y As Integer)
                                 GetType(Control).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(view, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
                             End Sub
