@@ -2,14 +2,6 @@ Imports System.IO
 
 Public Class RunTests
 
-    ''' <summary>Loads the sequences, then the mass list and MGF file in the order given.</summary>
-    Private Shared Sub LoadFiles(main As Form, folder As String, ParamArray order() As String)
-        ClickAnswering(main, "Button3", Path.Combine(folder, "proteins.txt"))
-        For Each name In order
-            ClickAnswering(main, If(name.EndsWith(".mgf"), "Button5", "Button4"), Path.Combine(folder, name))
-        Next
-    End Sub
-
     Private Shared Function Results(main As Form) As String()
         Return Find(Of ListBox)(main, "ListBox1").Items.Cast(Of String)().ToArray()
     End Function

@@ -5,9 +5,7 @@ Public Class SpectrumTests
 
     ''' <summary>Runs on the test data and selects the match line in the result list.</summary>
     Private Shared Sub RunAndSelectMatch(main As Form, folder As String, withMgf As Boolean)
-        ClickAnswering(main, "Button3", Path.Combine(folder, "proteins.txt"))
-        ClickAnswering(main, "Button4", Path.Combine(folder, "masses.txt"))
-        If withMgf Then ClickAnswering(main, "Button5", Path.Combine(folder, "spectra.mgf"))
+        LoadFiles(main, folder, If(withMgf, {"masses.txt", "spectra.mgf"}, {"masses.txt"}))
         ClickAnswering(main, "Button1", "OK", "OK")
         Dim results = Find(Of ListBox)(main, "ListBox1")
         results.SelectedIndex = results.Items.Cast(Of String)().ToList().FindIndex(Function(l) l.Contains("AGKLVEK"))

@@ -79,6 +79,14 @@ Public Module Ui
         Assert.Equal(0, unexpected)
     End Sub
 
+    ''' <summary>Loads the sequences, then the mass list and MGF file in the order given.</summary>
+    Public Sub LoadFiles(main As Form, folder As String, ParamArray order() As String)
+        ClickAnswering(main, "Button3", Path.Combine(folder, "proteins.txt"))
+        For Each name In order
+            ClickAnswering(main, If(name.EndsWith(".mgf"), "Button5", "Button4"), Path.Combine(folder, name))
+        Next
+    End Sub
+
     ''' <summary>Copies the test data into a new folder, so that a report lands beside a copy.</summary>
     Public Function DataCopy() As String
         Dim folder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
