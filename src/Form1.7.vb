@@ -164,8 +164,7 @@ Partial Public Class Form1
                 mmax = mmaxst + mshift
                 mminst = mmin
                 mmaxst = mmax
-                ' g2 is assigned only in the zoom branch, so a shift draws on the surface made by
-                ' the last zoom release.
+                g2 = myForms.CustomerForm.CreateGraphics()
                 g2.Clear(SystemColors.Control)
                 g2.DrawLine(Pens.Black, ltx, 400 + lty, 730 + ltx, 400 + lty)
                 g2.DrawLine(Pens.Black, ltx, lty, ltx, 400 + lty)

@@ -68,15 +68,15 @@ Public Class SpectrumTests
                 Dim shown = Function() New Double() {Field(main, "mminst"), Field(main, "mmaxst")}
                 Dim largest = 1617.66294
 
-                mouse("OnMouseDown", 385, 200)
-                mouse("OnMouseUp", 111, 200)
-                Assert.Equal({largest * 91 / 730, largest * 365 / 730}, shown(), New Tolerance())
-                mouse("OnMouseDown", 300, 100)
-                mouse("OnMouseUp", 300, 100)
-                Assert.Equal({0, largest}, shown(), New Tolerance())
                 mouse("OnMouseDown", 100, 430)
                 mouse("OnMouseUp", 173, 430)
                 Assert.Equal({-largest / 10, largest * 9 / 10}, shown(), New Tolerance())
+                mouse("OnMouseDown", 385, 200)
+                mouse("OnMouseUp", 111, 200)
+                Assert.Equal({largest * (91 / 730 - 1 / 10), largest * (365 / 730 - 1 / 10)}, shown(), New Tolerance())
+                mouse("OnMouseDown", 300, 100)
+                mouse("OnMouseUp", 300, 100)
+                Assert.Equal({0, largest}, shown(), New Tolerance())
             End Sub)
     End Sub
 
