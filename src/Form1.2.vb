@@ -9,7 +9,7 @@ Partial Public Class Form1
         openFileDialog1.Filter = _
             "txt files (*.txt)|*.txt|All files (*.*)|*.*"
 
-        openFileDialog1.ShowDialog()
+        If openFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         filename2 = openFileDialog1.FileName
         ' The first pass only groups and counts lines; the file is read again below to take the
         ' values. Each line needs at least three tab-separated fields, or sl(2) fails.
@@ -61,7 +61,7 @@ Partial Public Class Form1
         openFileDialog2.Filter = _
             "mgf files (*.mgf)|*.mgf|All files (*.*)|*.*"
 
-        openFileDialog2.ShowDialog()
+        If openFileDialog2.ShowDialog() <> DialogResult.OK Then Exit Sub
         MGF_filename = openFileDialog2.FileName
         FileOpen(1, MGF_filename, OpenMode.Input)
 

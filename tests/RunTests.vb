@@ -134,4 +134,17 @@ Public Class RunTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub CancelledLoadsKeepTheFilesLoadedBefore()
+        Dim folder = DataCopy()
+        WithProgram(
+            Sub(main)
+                LoadFiles(main, folder, "masses.txt", "spectra.mgf")
+                ClickAnswering(main, "Button4", "Cancel")
+                ClickAnswering(main, "Button5", "Cancel")
+                ClickAnswering(main, "Button1", "OK", "OK")
+                Assert.Equal(17, MatchFields(main).Length)
+            End Sub)
+    End Sub
+
 End Class

@@ -49,8 +49,8 @@ Public Module Ui
 
     ''' <summary>
     ''' Clicks a button while a timer answers the dialogs it opens, in order: a path is typed into a
-    ''' file dialog's name box and Open pressed; "OK" presses a message box's OK. A dialog beyond
-    ''' those is closed and fails the test.
+    ''' file dialog's name box and Open pressed; "OK" presses a message box's OK; "Cancel" presses a
+    ''' dialog's Cancel. A dialog beyond those is closed and fails the test.
     ''' </summary>
     Public Sub ClickAnswering(form As Form, button As String, ParamArray answers() As String)
         Dim pending As New Queue(Of String)(answers)
@@ -64,6 +64,9 @@ Public Module Ui
                     If press Is Nothing OrElse Not dialog.Visible Then Continue For
                     If pending.Count = 0 Then
                         unexpected += 1
+                    ElseIf pending.Peek() = "Cancel" Then
+                        pending.Dequeue()
+                        press = buttons.First(Function(b) b.Text = "Cancel")
                     ElseIf press.Text = "Open" Then
                         dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = pending.Dequeue()
                     Else
