@@ -131,9 +131,8 @@ Partial Public Class Form1
             line = line & pr(r).prseq(q + p) & vbTab
 
             If MSMS_L_Found = True Then
-                ' The report column is not divided by pc(pn), so it can differ from the list
-                ' value.
-                line = line & Format((CDbl(fmc) / CDbl(((2 * (i - 1)) + (2 * (p - 1))))) * 100, "###") & vbTab & Format((fic / tfri) * 100, "###") & vbTab
+                ' Divided by pc(pn) like the list value.
+                line = line & Format((CDbl(fmc) / CDbl(((2 * (i - 1)) + (2 * (p - 1))))) * 100 / pc(pn), "###") & vbTab & Format((fic / tfri) * 100, "###") & vbTab
                 If CLcl1(CL) Then
                     clclmsum = 0
                     For i1 = 1 To 4

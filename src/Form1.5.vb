@@ -224,12 +224,12 @@ Partial Public Class Form1
                 ' pml ascends, so once dy exceeds the remaining window every later i5 does too.
                 ' Each pair is therefore taken once, with the lighter peptide as i5.
                 If dy > mh Then Exit For
+                ncount = 0
                 ' Stops at 1, so slot 0 is never the second partner.
                 For i6 = llm To 1 Step -1
                     cmh = pml(i6)
                     If cmh < mh Then
                         llm = i6
-                        ncount = 0
                         If cmh > cmh0 Then
                             If ncount = 0 Then lnpep = llm
                             ncount = ncount + 1
@@ -237,8 +237,8 @@ Partial Public Class Form1
                             mdxm(ii) = True
                         Else
                             ' Everything further down is lighter than the window. llm is reset to
-                            ' the last match because a larger dy moves the window down and the
-                            ' next scan can start there.
+                            ' the first (highest) match because a larger dy moves the window down
+                            ' and the next scan can start there.
                             llm = lnpep
                             Exit For
                         End If
@@ -289,12 +289,12 @@ Partial Public Class Form1
                 cmh0 = cmass - masst - dy
                 mh = cmass + masst - dy
                 If dy > mh Then Exit For
+                ncount = 0
                 For i6 = llm To 1 Step -1
                     ' scanning down through pml( from llm
                     cmh = pml(i6)
                     If cmh < mh Then
                         llm = i6
-                        ncount = 0
                         If cmh > cmh0 Then  ' match criterion: cmh0 < cmh < mh
                             If ncount = 0 Then lnpep = llm
                             ncount = ncount + 1

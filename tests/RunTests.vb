@@ -29,13 +29,29 @@ Public Class RunTests
     End Sub
 
     <Fact>
+    Public Sub IsobaricPeptidesArePairedWithEveryPartner()
+        Dim folder = DataCopy()
+        WithProgram(
+            Sub(main)
+                ClickAnswering(main, "Button4", Path.Combine(folder, "masses.txt"))
+                ' GAKLVEK and SMKTEEK have the masses of AGKLVEK and MSKTEEK.
+                Find(Of TextBox)(main, "TextBox9").Text = String.Join(Environment.NewLine, {">P1", "AGKLVEKPGR", ">P2", "MSKTEEKR", ">P3", "GAKLVEKPGR", ">P4", "SMKTEEKR"})
+                ClickAnswering(main, "Button1", "OK", "OK")
+                Dim pairs = Results(main).Where(Function(l) l.Contains(" ppm ")).Select(Function(l) l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)).Select(Function(f) f(8) & " " & f(11))
+                Assert.Equal({"(-)AGKLVEK(P) (-)MSKTEEK(R)", "(-)AGKLVEK(P) (-)SMKTEEK(R)", "(-)GAKLVEK(P) (-)MSKTEEK(R)", "(-)GAKLVEK(P) (-)SMKTEEK(R)"}, pairs.OrderBy(Function(x) x))
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub WriteToFileReportsTheMatchAndTheUnmatchedMasses()
         Dim folder = DataCopy()
+        Dim coverage As String = Nothing
         WithProgram(
             Sub(main)
                 LoadFiles(main, folder, "masses.txt", "spectra.mgf")
                 Find(Of CheckBox)(main, "CheckBox4").Checked = True
                 ClickAnswering(main, "Button1", "OK", "OK", "OK")
+                coverage = MatchFields(main)(14)
             End Sub)
         Dim report = File.ReadAllLines(Path.Combine(folder, "masses_DXMSMS.txt"))
         Dim masses = File.ReadAllLines(Path.Combine(folder, "masses.txt"))
@@ -46,6 +62,7 @@ Public Class RunTests
         Assert.Equal(masses(1).Split(ControlChars.Tab), row.Take(3))
         Assert.Equal({"1", "1", "7", "3", "-", "AGKLVEK", "P", "2", "1", "7", "3", "-", "MSKTEEK", "R"}, row.Skip(6).Take(14))
         Assert.Equal(27, row.Length)
+        Assert.Equal(coverage, row(20))
     End Sub
 
     ''' <summary>Runs and returns the number of peptides that passed the filters.</summary>
