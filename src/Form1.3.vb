@@ -129,11 +129,12 @@ Private Sub Fragments_Match_H()
             Next i3
             'Finally to take into account the false CL's on termal K amino acids........
             If CLcl1(CL) <> 0 Then
-                ' These are whole-peptide masses plus CLcl1 or CLcl2, with no N14N15dm term.
-                m1clcl1 = (pr(k).prpm(i, j) + CLcl1(CL) + H2O + H + H * (i4 - 1)) / i4
-                m1clcl2 = (pr(k).prpm(i, j) + CLcl2(CL) + H2O + H + H * (i4 - 1)) / i4
-                m2clcl1 = (pr(r).prpm(p, q) + CLcl1(CL) + H2O + H + H * (i4 - 1)) / i4
-                m2clcl2 = (pr(r).prpm(p, q) + CLcl2(CL) + H2O + H + H * (i4 - 1)) / i4
+                ' These are whole-peptide masses plus CLcl1 or CLcl2, shifted as the blocks above
+                ' shift them: pr(r) always, pr(k) only when CheckBox7 is not checked.
+                m1clcl1 = (pr(k).prpm(i, j) + CLcl1(CL) + H2O + H + If(CheckBox7.CheckState = CheckState.Checked, 0, N14N15dm * pr(k).prpnn(i, j)) + H * (i4 - 1)) / i4
+                m1clcl2 = (pr(k).prpm(i, j) + CLcl2(CL) + H2O + H + If(CheckBox7.CheckState = CheckState.Checked, 0, N14N15dm * pr(k).prpnn(i, j)) + H * (i4 - 1)) / i4
+                m2clcl1 = (pr(r).prpm(p, q) + CLcl1(CL) + H2O + H + N14N15dm * pr(r).prpnn(p, q) + H * (i4 - 1)) / i4
+                m2clcl2 = (pr(r).prpm(p, q) + CLcl2(CL) + H2O + H + N14N15dm * pr(r).prpnn(p, q) + H * (i4 - 1)) / i4
             End If
             ' Each peak is tested against every predicted ion with its own tolerance frmt(i2),
             ' using a strict <. A peak that fits several ions or charge states adds to fmc, and

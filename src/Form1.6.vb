@@ -249,10 +249,10 @@ Partial Public Class Form1
                     ss = sb + sb2
                     rc.AppendText(ss + vbNewLine)
 
-                    ' Every peak is tested against all eight predicted values of this row.
-                    ' frmt(i2) is the peak's own tolerance.
+                    ' Every peak is tested against the predicted values of each peptide that this
+                    ' row reaches. frmt(i2) is the peak's own tolerance.
                     For i2 = 1 To nfr
-                        If (Math.Abs(us1 - frm(i2)) < frmt(i2)) Then
+                        If (pos < i And Math.Abs(us1 - frm(i2)) < frmt(i2)) Then
                             ' The offsets are measured from lt, the text length before this row.
                             ' us1 starts at 1 + 3 + 1 = 5, ds1 at 30, os1 at 57, os2 at 66, ts1 at
                             ' 82 and ts2 at 91. Changing any column width or prefix moves every
@@ -265,40 +265,40 @@ Partial Public Class Form1
                             frmms(i2) = "1b" + Trim(Str(pos)) + "+" + Trim(Str(i4))
 
                         End If
-                        If (Math.Abs(us2 - frm(i2)) < frmt(i2)) Then
-                            rc.Select(lt + 15, 9)
+                        If (pos < i And Math.Abs(us2 - frm(i2)) < frmt(i2)) Then
+                            rc.Select(lt + 14, 9)
                             rc.SelectionColor = Color.Red
                             frmms(i2) = "1bcl" + Trim(Str(pos)) + "+" + Trim(Str(i4))
                         End If
 
-                        If (Math.Abs(ds1 - frm(i2)) < frmt(i2)) Then
+                        If (pos < i And Math.Abs(ds1 - frm(i2)) < frmt(i2)) Then
                             rc.Select(lt + 30, 9)
                             rc.SelectionColor = Color.Red
                             frmms(i2) = "1y" + Trim(Str(i - pos)) + "+" + Trim(Str(i4))
                         End If
-                        If (Math.Abs(ds2 - frm(i2)) < frmt(i2)) Then
-                            rc.Select(lt + 40, 9)
+                        If (pos < i And Math.Abs(ds2 - frm(i2)) < frmt(i2)) Then
+                            rc.Select(lt + 39, 9)
                             rc.SelectionColor = Color.Red
                             frmms(i2) = "1ycl" + Trim(Str(i - pos)) + "+" + Trim(Str(i4))
                         End If
 
-                        If (Math.Abs(os1 - frm(i2)) < frmt(i2)) Then
+                        If (pos < p And Math.Abs(os1 - frm(i2)) < frmt(i2)) Then
                             rc.Select(lt + 57, 9)
                             rc.SelectionColor = Color.Red
                             frmms(i2) = "2b" + Trim(Str(pos)) + "+" + Trim(Str(i4))
                         End If
-                        If (Math.Abs(os2 - frm(i2)) < frmt(i2)) Then
+                        If (pos < p And Math.Abs(os2 - frm(i2)) < frmt(i2)) Then
                             rc.Select(lt + 66, 9)
                             rc.SelectionColor = Color.Red
                             frmms(i2) = "2bcl" + Trim(Str(pos)) + "+" + Trim(Str(i4))
                         End If
 
-                        If (Math.Abs(ts1 - frm(i2)) < frmt(i2)) Then
+                        If (pos < p And Math.Abs(ts1 - frm(i2)) < frmt(i2)) Then
                             rc.Select(lt + 82, 9)
                             rc.SelectionColor = Color.Red
                             frmms(i2) = "2y" + Trim(Str(p - pos)) + "+" + Trim(Str(i4))
                         End If
-                        If (Math.Abs(ts2 - frm(i2)) < frmt(i2)) Then
+                        If (pos < p And Math.Abs(ts2 - frm(i2)) < frmt(i2)) Then
                             rc.Select(lt + 91, 9)
                             rc.SelectionColor = Color.Red
                             frmms(i2) = "2ycl" + Trim(Str(p - pos)) + "+" + Trim(Str(i4))
@@ -424,8 +424,8 @@ Partial Public Class Form1
                         seq1 = "(" + pr(k).prseq(j - 1) + ")" + seq1 + "(" + pr(k).prseq(j + i) + ")  " + Format(k, "###") + "  " + Format(j, "###") + "-" + Format(j + i - 1, "###")
 
                         If (CLcl1(CL) > 0) Then
-                            m1clcl1 = (pr(k).prpm(i, j) + CLcl1(CL) + H2O + H + H * (i4 - 1)) / i4
-                            m1clcl2 = (pr(k).prpm(i, j) + CLcl2(CL) + H2O + H + H * (i4 - 1)) / i4
+                            m1clcl1 = (pr(k).prpm(i, j) + CLcl1(CL) + H2O + H + (N14N15dm * pr(k).prpnn(i, j)) + H * (i4 - 1)) / i4
+                            m1clcl2 = (pr(k).prpm(i, j) + CLcl2(CL) + H2O + H + (N14N15dm * pr(k).prpnn(i, j)) + H * (i4 - 1)) / i4
                             seq1 = seq1 + "  " + Format(m1clcl1, "######.00") + "  " + Format(m1clcl2, "######.00")
                         End If
                         rc.AppendText(seq1 + vbNewLine)
@@ -455,8 +455,8 @@ Partial Public Class Form1
                         seq1 = "(" + pr(r).prseq(q - 1) + ")" + seq1 + "(" + pr(r).prseq(q + p) + ")  " + Format(r, "###") + "  " + Format(q, "###") + "-" + Format(q + p - 1, "###")
 
                         If (CLcl1(CL) > 0) Then
-                            m2clcl1 = (pr(r).prpm(p, q) + CLcl1(CL) + H2O + H + H * (i4 - 1)) / i4
-                            m2clcl2 = (pr(r).prpm(p, q) + CLcl2(CL) + H2O + H + H * (i4 - 1)) / i4
+                            m2clcl1 = (pr(r).prpm(p, q) + CLcl1(CL) + H2O + H + (N14N15dm * pr(r).prpnn(p, q)) + H * (i4 - 1)) / i4
+                            m2clcl2 = (pr(r).prpm(p, q) + CLcl2(CL) + H2O + H + (N14N15dm * pr(r).prpnn(p, q)) + H * (i4 - 1)) / i4
                             seq1 = seq1 + "  " + Format(m2clcl1, "######.00") + "  " + Format(m2clcl2, "######.00")
                         End If
                         rc.AppendText(seq1 + vbNewLine)
@@ -535,7 +535,7 @@ Partial Public Class Form1
                             rc.AppendText(ss + vbNewLine)
 
                             For i2 = 1 To nfr
-                                If (Math.Abs(us1 - frm(i2)) < frmt(i2)) Then
+                                If (pos < i And Math.Abs(us1 - frm(i2)) < frmt(i2)) Then
                                     rc.Select(lt + 5, 9)
                                     rc.SelectionColor = Color.Red
                                     ' A trailing apostrophe marks a match to a heavy-nitrogen
@@ -544,40 +544,40 @@ Partial Public Class Form1
                                     frmms(i2) = "1b" + Trim(Str(pos)) + "+" + Trim(Str(i4)) + "'"
 
                                 End If
-                                If (Math.Abs(us2 - frm(i2)) < frmt(i2)) Then
-                                    rc.Select(lt + 15, 9)
+                                If (pos < i And Math.Abs(us2 - frm(i2)) < frmt(i2)) Then
+                                    rc.Select(lt + 14, 9)
                                     rc.SelectionColor = Color.Red
                                     frmms(i2) = "1bcl" + Trim(Str(pos)) + "+" + Trim(Str(i4)) + "'"
                                 End If
 
-                                If (Math.Abs(ds1 - frm(i2)) < frmt(i2)) Then
+                                If (pos < i And Math.Abs(ds1 - frm(i2)) < frmt(i2)) Then
                                     rc.Select(lt + 30, 9)
                                     rc.SelectionColor = Color.Red
                                     frmms(i2) = "1y" + Trim(Str(i - pos)) + "+" + Trim(Str(i4)) + "'"
                                 End If
-                                If (Math.Abs(ds2 - frm(i2)) < frmt(i2)) Then
-                                    rc.Select(lt + 40, 9)
+                                If (pos < i And Math.Abs(ds2 - frm(i2)) < frmt(i2)) Then
+                                    rc.Select(lt + 39, 9)
                                     rc.SelectionColor = Color.Red
                                     frmms(i2) = "1ycl" + Trim(Str(i - pos)) + "+" + Trim(Str(i4)) + "'"
                                 End If
 
-                                If (Math.Abs(os1 - frm(i2)) < frmt(i2)) Then
+                                If (pos < p And Math.Abs(os1 - frm(i2)) < frmt(i2)) Then
                                     rc.Select(lt + 57, 9)
                                     rc.SelectionColor = Color.Red
                                     frmms(i2) = "2b" + Trim(Str(pos)) + "+" + Trim(Str(i4)) + "'"
                                 End If
-                                If (Math.Abs(os2 - frm(i2)) < frmt(i2)) Then
+                                If (pos < p And Math.Abs(os2 - frm(i2)) < frmt(i2)) Then
                                     rc.Select(lt + 66, 9)
                                     rc.SelectionColor = Color.Red
                                     frmms(i2) = "2bcl" + Trim(Str(pos)) + "+" + Trim(Str(i4)) + "'"
                                 End If
 
-                                If (Math.Abs(ts1 - frm(i2)) < frmt(i2)) Then
+                                If (pos < p And Math.Abs(ts1 - frm(i2)) < frmt(i2)) Then
                                     rc.Select(lt + 82, 9)
                                     rc.SelectionColor = Color.Red
                                     frmms(i2) = "2y" + Trim(Str(p - pos)) + "+" + Trim(Str(i4)) + "'"
                                 End If
-                                If (Math.Abs(ts2 - frm(i2)) < frmt(i2)) Then
+                                If (pos < p And Math.Abs(ts2 - frm(i2)) < frmt(i2)) Then
                                     rc.Select(lt + 91, 9)
                                     rc.SelectionColor = Color.Red
                                     frmms(i2) = "2ycl" + Trim(Str(p - pos)) + "+" + Trim(Str(i4)) + "'"
@@ -641,8 +641,8 @@ Partial Public Class Form1
                         seq1 = "(" + pr(r).prseq(q - 1) + ")" + seq1 + "(" + pr(r).prseq(q + p) + ")  " + Format(r, "###") + "  " + Format(q, "###") + "-" + Format(q + p - 1, "###")
 
                         If (CLcl1(CL) > 0) Then
-                            m2clcl1 = (pr(r).prpm(p, q) + CLcl1(CL) + H2O + H + H * (i4 - 1)) / i4
-                            m2clcl2 = (pr(r).prpm(p, q) + CLcl2(CL) + H2O + H + H * (i4 - 1)) / i4
+                            m2clcl1 = (pr(r).prpm(p, q) + CLcl1(CL) + H2O + H + (N14N15dm * pr(r).prpnn(p, q)) + H * (i4 - 1)) / i4
+                            m2clcl2 = (pr(r).prpm(p, q) + CLcl2(CL) + H2O + H + (N14N15dm * pr(r).prpnn(p, q)) + H * (i4 - 1)) / i4
                             seq1 = seq1 + "  " + Format(m2clcl1, "######.00") + "  " + Format(m2clcl2, "######.00")
                         End If
                         rc.AppendText(seq1 + vbNewLine)
@@ -722,46 +722,46 @@ Partial Public Class Form1
                             rc.AppendText(ss + vbNewLine)
 
                             For i2 = 1 To nfr
-                                If (Math.Abs(us1 - frm(i2)) < frmt(i2)) Then
+                                If (pos < i And Math.Abs(us1 - frm(i2)) < frmt(i2)) Then
                                     rc.Select(lt + 5, 9)
                                     rc.SelectionColor = Color.Red
                                     frmms(i2) = "1b" + Trim(Str(pos)) + "+" + Trim(Str(i4)) + "'"
 
                                 End If
-                                If (Math.Abs(us2 - frm(i2)) < frmt(i2)) Then
-                                    rc.Select(lt + 15, 9)
+                                If (pos < i And Math.Abs(us2 - frm(i2)) < frmt(i2)) Then
+                                    rc.Select(lt + 14, 9)
                                     rc.SelectionColor = Color.Red
                                     frmms(i2) = "1bcl" + Trim(Str(pos)) + "+" + Trim(Str(i4)) + "'"
                                 End If
 
-                                If (Math.Abs(ds1 - frm(i2)) < frmt(i2)) Then
+                                If (pos < i And Math.Abs(ds1 - frm(i2)) < frmt(i2)) Then
                                     rc.Select(lt + 30, 9)
                                     rc.SelectionColor = Color.Red
                                     frmms(i2) = "1y" + Trim(Str(i - pos)) + "+" + Trim(Str(i4)) + "'"
                                 End If
-                                If (Math.Abs(ds2 - frm(i2)) < frmt(i2)) Then
-                                    rc.Select(lt + 40, 9)
+                                If (pos < i And Math.Abs(ds2 - frm(i2)) < frmt(i2)) Then
+                                    rc.Select(lt + 39, 9)
                                     rc.SelectionColor = Color.Red
                                     frmms(i2) = "1ycl" + Trim(Str(i - pos)) + "+" + Trim(Str(i4)) + "'"
                                 End If
 
-                                If (Math.Abs(os1 - frm(i2)) < frmt(i2)) Then
+                                If (pos < p And Math.Abs(os1 - frm(i2)) < frmt(i2)) Then
                                     rc.Select(lt + 57, 9)
                                     rc.SelectionColor = Color.Red
                                     frmms(i2) = "2b" + Trim(Str(pos)) + "+" + Trim(Str(i4)) + "'"
                                 End If
-                                If (Math.Abs(os2 - frm(i2)) < frmt(i2)) Then
+                                If (pos < p And Math.Abs(os2 - frm(i2)) < frmt(i2)) Then
                                     rc.Select(lt + 66, 9)
                                     rc.SelectionColor = Color.Red
                                     frmms(i2) = "2bcl" + Trim(Str(pos)) + "+" + Trim(Str(i4)) + "'"
                                 End If
 
-                                If (Math.Abs(ts1 - frm(i2)) < frmt(i2)) Then
+                                If (pos < p And Math.Abs(ts1 - frm(i2)) < frmt(i2)) Then
                                     rc.Select(lt + 82, 9)
                                     rc.SelectionColor = Color.Red
                                     frmms(i2) = "2y" + Trim(Str(p - pos)) + "+" + Trim(Str(i4)) + "'"
                                 End If
-                                If (Math.Abs(ts2 - frm(i2)) < frmt(i2)) Then
+                                If (pos < p And Math.Abs(ts2 - frm(i2)) < frmt(i2)) Then
                                     rc.Select(lt + 91, 9)
                                     rc.SelectionColor = Color.Red
                                     frmms(i2) = "2ycl" + Trim(Str(p - pos)) + "+" + Trim(Str(i4)) + "'"

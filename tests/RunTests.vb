@@ -25,6 +25,12 @@ Public Class RunTests
                 Assert.Equal({"2", "2104.96", "(-)AGKLVEK(P)", "1", "1-7", "(-)MSKTEEK(R)", "2", "1-7"}, {f(0), f(1), f(8), f(9), f(10), f(11), f(12), f(13)})
                 Assert.Equal(17, f.Length)
                 Assert.True(Val(f(14)) > 0 AndAlso Val(f(15)) > 0)
+                Assert.Equal("....", f(16))
+
+                ' With 15N fragments, the peak at peptide 1's 15N cleavage mass is found.
+                Find(Of CheckBox)(main, "CheckBox9").Checked = True
+                ClickAnswering(main, "Button1", "OK", "OK")
+                Assert.Equal("1...", MatchFields(main)(16))
             End Sub)
     End Sub
 

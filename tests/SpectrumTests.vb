@@ -3,16 +3,16 @@ Imports System.Reflection
 
 Public Class SpectrumTests
 
-    ''' <summary>Runs on the test data and selects the match line in the result list.</summary>
-    Private Shared Sub RunAndSelectMatch(main As Form, folder As String, withMgf As Boolean)
-        LoadFiles(main, folder, If(withMgf, {"masses.txt", "spectra.mgf"}, {"masses.txt"}))
+    ''' <summary>Runs on the files given and selects the match line that holds the peptide.</summary>
+    Private Shared Sub RunAndSelectMatch(main As Form, folder As String, peptide As String, ParamArray files() As String)
+        LoadFiles(main, folder, files)
         ClickAnswering(main, "Button1", "OK", "OK")
         Dim results = Find(Of ListBox)(main, "ListBox1")
-        results.SelectedIndex = results.Items.Cast(Of String)().ToList().FindIndex(Function(l) l.Contains("AGKLVEK"))
+        results.SelectedIndex = results.Items.Cast(Of String)().ToList().FindIndex(Function(l) l.Contains(peptide))
     End Sub
 
     Private Shared Function OpenSpectrum(main As Form, folder As String) As Form
-        RunAndSelectMatch(main, folder, True)
+        RunAndSelectMatch(main, folder, "AGKLVEK", "masses.txt", "spectra.mgf")
         ClickAnswering(main, "Button6")
         Return SpectrumViews().Single()
     End Function
@@ -53,6 +53,33 @@ Public Class SpectrumTests
                 Dim heavy = SpectrumViews().Last().Controls.OfType(Of RichTextBox)().Single()
                 Assert.Equal(3, heavy.Lines.Count(Function(l) l = "15N fragments:"))
                 Assert.Equal(36, heavy.Lines.Count(Function(l) l.StartsWith("b")))
+
+                ' A 15N table shifts the cleavage masses of each labelled peptide by its nitrogens.
+                Dim shift = Function(peptide As String) As Double
+                                Dim masses = SpectrumViews().Last().Controls.OfType(Of RichTextBox)().Single().Lines.Where(Function(l) l.StartsWith(peptide)).Select(Function(l) Val(l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)(3))).ToArray()
+                                Return masses(3) - masses(0)
+                            End Function
+                Assert.InRange(shift("(-)AGKLVEK"), 8.96, 8.99)
+                Assert.InRange(shift("(-)MSKTEEK"), 8.96, 8.99)
+                Find(Of CheckBox)(main, "CheckBox8").Checked = False
+                Find(Of CheckBox)(main, "CheckBox7").Checked = True
+                ClickAnswering(main, "Button6")
+                Assert.Equal(0.0, shift("(-)AGKLVEK"))
+                Assert.InRange(shift("(-)MSKTEEK"), 8.96, 8.99)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PeptidesOfUnequalLengthMatchOnlyInTheirOwnRows()
+        Dim folder = DataCopy()
+        ' AGKLVEK cross-linked to TEEKR, with one peak at TEEKR's b4.
+        File.WriteAllLines(Path.Combine(folder, "unequal.txt"), {"1914.89716" & vbTab & "100000" & vbTab & "30", "1932.84379" & vbTab & "90000" & vbTab & "30"})
+        File.WriteAllText(Path.Combine(folder, "unequal.mgf"), String.Join(vbCrLf, {"BEGIN IONS", "TITLE=unequal", "PEPMASS=638.97057 1000", "CHARGE=3+", "RTINSECONDS=1800", "SCANS=7", "488.23510 5000", "END IONS", ""}))
+        WithProgram(
+            Sub(main)
+                RunAndSelectMatch(main, folder, "TEEKR", "unequal.txt", "unequal.mgf")
+                ClickAnswering(main, "Button6")
+                Assert.Equal("1b4+1", CType(Field(main, "frmms"), String())(1))
             End Sub)
     End Sub
 
@@ -85,7 +112,7 @@ Public Class SpectrumTests
         Dim folder = DataCopy()
         WithProgram(
             Sub(main)
-                RunAndSelectMatch(main, folder, False)
+                RunAndSelectMatch(main, folder, "AGKLVEK", "masses.txt")
                 ClickAnswering(main, "Button6", "OK")
                 Assert.Empty(SpectrumViews())
             End Sub)
