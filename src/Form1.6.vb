@@ -16,9 +16,8 @@ Partial Public Class Form1
         Dim sb As String, sb2 As String, ss As String, seq1 As String
         Dim lt As Integer, l1 As Integer, fmax As Integer
 
+        If ListBox1.SelectedItem Is Nothing Then Exit Sub
         Dim form2 As New Form
-
-        myForms.CustomerForm = form2
 
         Dim msmsList As New ListBox
         Dim msmsList2 As New ListBox
@@ -319,10 +318,12 @@ Partial Public Class Form1
             Dim myFont As New System.Drawing.Font("Courier New", 8.25)
             Dim myGraph As Graphics
 
-            ' Drawing through CreateGraphics is not kept by the form. Anything that makes the
-            ' window repaint erases the plot, so the new window's first paint runs before it.
-            Application.DoEvents()
-            myGraph = form2.CreateGraphics()
+            ' The plot is drawn into the window's background image, which every repaint shows
+            ' again. Zoom and shift redraw into the image of the last window shown.
+            myForms.CustomerForm = form2
+            form2.BackgroundImageLayout = ImageLayout.None
+            form2.BackgroundImage = New Bitmap(form2.ClientSize.Width, form2.ClientSize.Height)
+            myGraph = Graphics.FromImage(form2.BackgroundImage)
 
             ' Plot area: x from ltx to ltx + 730, baseline at y = lty + 400, and the top of the y
             ' axis at lty.
@@ -806,6 +807,8 @@ Partial Public Class Form1
                 End If
 
             Next
+            myGraph.Dispose()
+            myFont.Dispose()
         Else
             ' Reached only when Find_MSMS_L returns False. In that case form2 is created but never
             ' shown.

@@ -47,9 +47,8 @@ Partial Public Class Form1
                 If 20 < e.Y And e.Y < 420 Then
 
                     lmbux = e.X
-                    ' CreateGraphics drawing is not kept, so a repaint of the form erases the
-                    ' spectrum until the next zoom or shift.
-                    g2 = myForms.CustomerForm.CreateGraphics()
+                    ' Drawn into the window's background image, which a repaint shows again.
+                    g2 = Graphics.FromImage(myForms.CustomerForm.BackgroundImage)
                     g2.Clear(SystemColors.Control)
 
                     xmin = lmbdx
@@ -146,6 +145,8 @@ Partial Public Class Form1
                         End If
 
                     Next
+                    g2.Dispose()
+                    myForms.CustomerForm.Invalidate()
                 End If
             End If
         End If
@@ -164,7 +165,7 @@ Partial Public Class Form1
                 mmax = mmaxst + mshift
                 mminst = mmin
                 mmaxst = mmax
-                g2 = myForms.CustomerForm.CreateGraphics()
+                g2 = Graphics.FromImage(myForms.CustomerForm.BackgroundImage)
                 g2.Clear(SystemColors.Control)
                 g2.DrawLine(Pens.Black, ltx, 400 + lty, 730 + ltx, 400 + lty)
                 g2.DrawLine(Pens.Black, ltx, lty, ltx, 400 + lty)
@@ -219,8 +220,11 @@ Partial Public Class Form1
                         End If
                     End If
                 Next
+                g2.Dispose()
+                myForms.CustomerForm.Invalidate()
             End If
         End If
+        ff1.Dispose()
     End Sub
 
     Private Sub Button2_Click_Handler(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button2.Click

@@ -39,7 +39,8 @@ Public Class SpectrumTests
                 tables.Select(tables.Text.IndexOf(" 129.07") + 1, 6)
                 Assert.NotEqual(Color.Red.ToArgb(), tables.SelectionColor.ToArgb())
 
-                ' The plot is still there once the window has painted.
+                ' The plot is still there once the window has painted again.
+                view.Refresh()
                 Application.DoEvents()
                 Using shot As New Bitmap(730, 400)
                     Using g = Graphics.FromImage(shot)
