@@ -1,6 +1,3 @@
-Imports System.Drawing.Drawing2D
-Imports System.Drawing.Printing
-
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
@@ -48,7 +45,7 @@ Partial Public Class Form1
 
                     lmbux = e.X
                     ' Drawn into the window's background image, which a repaint shows again.
-                    g2 = Graphics.FromImage(myForms.CustomerForm.BackgroundImage)
+                    g2 = Graphics.FromImage(myForms.SpectrumForm.BackgroundImage)
                     g2.Clear(SystemColors.Control)
 
                     xmin = lmbdx
@@ -146,7 +143,7 @@ Partial Public Class Form1
 
                     Next
                     g2.Dispose()
-                    myForms.CustomerForm.Invalidate()
+                    myForms.SpectrumForm.Invalidate()
                 End If
             End If
         End If
@@ -165,7 +162,7 @@ Partial Public Class Form1
                 mmax = mmaxst + mshift
                 mminst = mmin
                 mmaxst = mmax
-                g2 = Graphics.FromImage(myForms.CustomerForm.BackgroundImage)
+                g2 = Graphics.FromImage(myForms.SpectrumForm.BackgroundImage)
                 g2.Clear(SystemColors.Control)
                 g2.DrawLine(Pens.Black, ltx, 400 + lty, 730 + ltx, 400 + lty)
                 g2.DrawLine(Pens.Black, ltx, lty, ltx, 400 + lty)
@@ -221,7 +218,7 @@ Partial Public Class Form1
                     End If
                 Next
                 g2.Dispose()
-                myForms.CustomerForm.Invalidate()
+                myForms.SpectrumForm.Invalidate()
             End If
         End If
         ff1.Dispose()

@@ -320,7 +320,7 @@ Partial Public Class Form1
 
             ' The plot is drawn into the window's background image, which every repaint shows
             ' again. Zoom and shift redraw into the image of the last window shown.
-            myForms.CustomerForm = form2
+            myForms.SpectrumForm = form2
             form2.BackgroundImageLayout = ImageLayout.None
             form2.BackgroundImage = New Bitmap(form2.ClientSize.Width, form2.ClientSize.Height)
             myGraph = Graphics.FromImage(form2.BackgroundImage)
