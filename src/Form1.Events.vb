@@ -96,12 +96,12 @@ Partial Public Class Form1
                         ' The bounds are strict, so a peak lying exactly on the window edge is not
                         ' drawn.
                         If frm(i1) > mmin And frm(i1) < mmax Then
-                            x1 = CInt(ltx + Math.Round((frm(i1) - mmin) * 730 / mr))
+                            x1 = ltx + Math.Round((frm(i1) - mmin) * 730 / mr)
                             tx = x1
-                            y1 = CInt(lty + 400)
+                            y1 = lty + 400
                             ' Height scales to maxfri. For example, fri = maxfri / 2 gives y2 =
                             ' 220, halfway up the 400 px axis.
-                            y2 = CInt(lty + 400 - fri(i1) * 400 / maxfri)
+                            y2 = lty + 400 - fri(i1) * 400 / maxfri
                             If frmm(i1) = True Then
                                 g2.DrawLine(Pens.Red, x1, y1, tx, y2)
                                 ' A matched peak is labelled only when it is more than 40 px tall
@@ -181,10 +181,10 @@ Partial Public Class Form1
 
                 For i1 = 1 To nfr
                     If frm(i1) > mmin And frm(i1) < mmax Then
-                        x1 = CInt(ltx + Math.Round((frm(i1) - mmin) * 730 / mr))
+                        x1 = ltx + Math.Round((frm(i1) - mmin) * 730 / mr)
                         tx = x1
-                        y1 = CInt(lty + 400)
-                        y2 = CInt(lty + 400 - fri(i1) * 400 / maxfri)
+                        y1 = lty + 400
+                        y2 = lty + 400 - fri(i1) * 400 / maxfri
                         If frmm(i1) = True Then
                             g2.DrawLine(Pens.Red, x1, y1, tx, y2)
                             If y2 < 20 + 360 Then

@@ -28,7 +28,7 @@ Partial Public Class Form1
     Dim m2clcl2 As Double
     Dim frmm() As Boolean
     Dim clclm() As Boolean
-    Dim N14N15dm
+    Dim N14N15dm As Double
     Dim CL As Integer
     Dim d As Double
     Dim pc() As Integer

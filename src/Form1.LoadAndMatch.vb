@@ -157,7 +157,7 @@ Partial Public Class Form1
 
     Private Function Find_MSMS_L() As Boolean
 
-        Dim f As Boolean : f = False : MSMS_L_Found = False
+        MSMS_L_Found = False
         Dim dm As Double, m1 As Double
         ReDim clclm(4) : pn = 0
         ' This is a ppm window. For example, mass 2000 with pt 10 gives 0.02.
@@ -170,7 +170,6 @@ Partial Public Class Form1
                     ' The loop does not stop at the first hit, so the last matching precursor in
                     ' file order is used.
                     pn = i2
-                    f = True
                     MSMS_L_Found = True
                 End If
             End If
@@ -204,7 +203,7 @@ Partial Public Class Form1
             Next
         End If
 
-        Return f
+        Return MSMS_L_Found
 
     End Function
 

@@ -31,8 +31,8 @@ Partial Public Class Form1
     Private cmass As Double
     Private tfri As Double
     Private MSMS_L_Found As Boolean
-    Private H As Object
-    Private H2O As Object
+    Private H As Double
+    Private H2O As Double
 
     Private nmds As Integer
     Private nnmds As Integer
@@ -72,7 +72,7 @@ Partial Public Class Form1
         If MSMS_L_Found = True Then
             ' The denominator is 2(i-1)+2(p-1), so i=5 and p=4 give 14, and fmc=7 gives 50 before
             ' dividing by pc(pn). Two one-residue peptides make it zero.
-            line = line & "  " & Format((CDbl(fmc) / CDbl(((2 * (i - 1)) + (2 * (p - 1))))) * 100 / pc(pn), "###") & "  " & Format((fic / tfri) * 100, "###") & " "
+            line = line & "  " & Format((fmc / (2 * (i - 1) + 2 * (p - 1))) * 100 / pc(pn), "###") & "  " & Format((fic / tfri) * 100, "###") & " "
             If CLcl1(CL) Then
                 For i1 = 1 To 4
                     If clclm(i1) Then
@@ -132,7 +132,7 @@ Partial Public Class Form1
 
             If MSMS_L_Found = True Then
                 ' Divided by pc(pn) like the list value.
-                line = line & Format((CDbl(fmc) / CDbl(((2 * (i - 1)) + (2 * (p - 1))))) * 100 / pc(pn), "###") & vbTab & Format((fic / tfri) * 100, "###") & vbTab
+                line = line & Format((fmc / (2 * (i - 1) + 2 * (p - 1))) * 100 / pc(pn), "###") & vbTab & Format((fic / tfri) * 100, "###") & vbTab
                 If CLcl1(CL) Then
                     clclmsum = 0
                     For i1 = 1 To 4

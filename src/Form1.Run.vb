@@ -34,7 +34,7 @@ Partial Public Class Form1
     Dim irt As Double
     Dim intrt As Double
     Dim mdxmax As Double
-    Dim H3O As Object
+    Dim H3O As Double
     Dim start As Date
     Dim filename2 As String
     Dim pepi(), pepj(), pepk() As Integer

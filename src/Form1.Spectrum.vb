@@ -309,11 +309,11 @@ Partial Public Class Form1
 
                 Next
 
-                rc.AppendText("" + vbNewLine)
+                rc.AppendText(vbNewLine)
             Next
 
-            AddHandler form2.MouseDown, New System.Windows.Forms.MouseEventHandler(AddressOf Me.form2_MouseDown)
-            AddHandler form2.MouseUp, New System.Windows.Forms.MouseEventHandler(AddressOf Me.form2_MouseUp)
+            AddHandler form2.MouseDown, AddressOf form2_MouseDown
+            AddHandler form2.MouseUp, AddressOf form2_MouseUp
 
             Dim myFont As New System.Drawing.Font("Courier New", 8.25)
             Dim myGraph As Graphics
@@ -589,7 +589,7 @@ Partial Public Class Form1
 
                         Next
 
-                        rc.AppendText("" + vbNewLine)
+                        rc.AppendText(vbNewLine)
                     Next
 
                 End If
@@ -773,7 +773,7 @@ Partial Public Class Form1
 
                         Next
 
-                        rc.AppendText("" + vbNewLine)
+                        rc.AppendText(vbNewLine)
                     Next
                 End If
             End If
