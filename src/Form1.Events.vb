@@ -1,5 +1,4 @@
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
 
     'Variables used to draw the frm axis limits and to plot the mfr peak listing
     Dim frmms() As String

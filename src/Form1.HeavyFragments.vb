@@ -1,5 +1,4 @@
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
 
     Friend WithEvents CheckBox6 As System.Windows.Forms.CheckBox
 

@@ -1,5 +1,4 @@
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
 
     Private Sub Load_MassLists(sender As System.Object, e As System.EventArgs) Handles Button4.Click
 

@@ -1,5 +1,4 @@
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
 
     Friend WithEvents ListBox1 As System.Windows.Forms.ListBox
     Friend WithEvents CheckBox5 As System.Windows.Forms.CheckBox

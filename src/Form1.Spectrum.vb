@@ -1,5 +1,4 @@
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Handler for Button6. It parses the match selected in ListBox1, finds its MS/MS block in the
