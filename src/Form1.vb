@@ -339,7 +339,7 @@ Partial Public Class Form1
     Private Sub RT_Tolerance_Choice_Change()
         rtt = Val(ComboBox8.Text)
     End Sub
-    Private Sub dMass_Tolerance_Choice_Change() Handles ComboBox9.SelectedIndexChanged
+    Private Sub dMass_Tolerance_Choice_Change()
         dmt = Val(ComboBox9.Text)
     End Sub
     Private Sub Int_Ratio_Tolerance_Choice_Change()
